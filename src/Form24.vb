@@ -1,0 +1,19 @@
+Public Class Form24
+    ''' <summary>
+    ''' Full file path, not a folder; Form16, Form19, Form20 and Form21 use it too, so any earlier
+    ''' save makes this skip.
+    ''' </summary>
+    Dim directory As String = "C:\Downloads\$Charset_7.png"
+    Dim title As String = "CharSet :: By Evnelor"
+
+
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+        If (System.IO.File.Exists(directory)) Then
+            MsgBox("Le fichier existe déjà ! ", MsgBoxStyle.Information, title)
+        Else
+            ' The success message appears only if this call returns without throwing.
+            My.Computer.Network.DownloadFile("http://www.hostingpics.net/viewer.php?id=200169image10.png", directory)
+            MsgBox("Le fichier a bien étè telechargé !", MsgBoxStyle.Information, title)
+        End If
+    End Sub
+End Class
