@@ -1,6 +1,6 @@
 Public Class Form21
     ''' <summary>
-    ''' Same path as Form16, Form19, Form20 and Form24; a file saved by any of them makes this skip.
+    ''' Same path as Form16, Form19 and Form20; a file saved by any of them makes this skip.
     ''' </summary>
     Dim directory As String = "C:\Downloads\$Charset_7.png"
     Dim title As String = "CharSet :: By Evnelor"

@@ -1,9 +1,8 @@
 Public Class Form24
     ''' <summary>
-    ''' Full file path, not a folder; Form16, Form19, Form20 and Form21 use it too, so any earlier
-    ''' save makes this skip.
+    ''' Full file path, not a folder; no other form here writes to it.
     ''' </summary>
-    Dim directory As String = "C:\Downloads\$Charset_7.png"
+    Dim directory As String = "C:\Downloads\$Charset_15.png"
     Dim title As String = "CharSet :: By Evnelor"
 
 
