@@ -12,8 +12,12 @@ Public Class Form11
             MsgBox("Le fichier existe déjà ! ", MsgBoxStyle.Information, title)
         Else
             ' A failure throws here, so the success message is never shown.
-            My.Computer.Network.DownloadFile(" http://img15.hostingpics.net/pics/734490image22.png", directory)
-            MsgBox("Le fichier a bien étè telechargé !", MsgBoxStyle.Information, title)
+            Try
+                My.Computer.Network.DownloadFile(" http://img15.hostingpics.net/pics/734490image22.png", directory)
+                MsgBox("Le fichier a bien étè telechargé !", MsgBoxStyle.Information, title)
+            Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.Critical, title)
+            End Try
         End If
     End Sub
 End Class

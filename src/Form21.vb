@@ -11,8 +11,12 @@ Public Class Form21
             MsgBox("Le fichier existe déjà ! ", MsgBoxStyle.Information, title)
         Else
             ' The success message appears only if this call returns without throwing.
-            My.Computer.Network.DownloadFile(" http://img15.hostingpics.net/pics/961637image18.png", directory)
-            MsgBox("Le fichier a bien étè telechargé !", MsgBoxStyle.Information, title)
+            Try
+                My.Computer.Network.DownloadFile(" http://img15.hostingpics.net/pics/961637image18.png", directory)
+                MsgBox("Le fichier a bien étè telechargé !", MsgBoxStyle.Information, title)
+            Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.Critical, title)
+            End Try
         End If
     End Sub
 End Class

@@ -72,7 +72,7 @@ Public Class FormTests
     <InlineData(GetType(Form19), "img15.hostingpics.net/pics/961637image18.png", "C:\Downloads\$Charset_7.png")>
     <InlineData(GetType(Form20), "img15.hostingpics.net/pics/961637image18.png", "C:\Downloads\$Charset_7.png")>
     <InlineData(GetType(Form21), "img15.hostingpics.net/pics/961637image18.png", "C:\Downloads\$Charset_7.png")>
-    <InlineData(GetType(Form24), "www.hostingpics.net/viewer.php", "C:\Downloads\$Charset_15.png")>
+    <InlineData(GetType(Form24), "img15.hostingpics.net/pics/200169image10.png", "C:\Downloads\$Charset_15.png")>
     Public Sub ClickSavesTheHostedImageAtTheFormsPath(ByVal formType As Type, ByVal url As String, ByVal saved As String)
         Dim bytes As Byte() = Guid.NewGuid().ToByteArray()
         Hold(url, bytes)
@@ -88,9 +88,17 @@ Public Class FormTests
         Assert.Equal(New Byte() {9}, IO.File.ReadAllBytes("C:\Downloads\$Charset_2.png"))
     End Sub
 
-    <Fact>
-    Public Sub FailedDownloadThrowsAndSavesNothing()
-        Assert.Throws(Of WebException)(Sub() Click(GetType(Form12)))
-        Assert.False(IO.File.Exists("C:\Downloads\$Charset_3.png"))
+    <Theory>
+    <InlineData(GetType(Form10), "C:\Downloads\$Charset_1.png")>
+    <InlineData(GetType(Form11), "C:\Downloads\$Charset_2.png")>
+    <InlineData(GetType(Form12), "C:\Downloads\$Charset_3.png")>
+    <InlineData(GetType(Form16), "C:\Downloads\$Charset_7.png")>
+    <InlineData(GetType(Form19), "C:\Downloads\$Charset_7.png")>
+    <InlineData(GetType(Form20), "C:\Downloads\$Charset_7.png")>
+    <InlineData(GetType(Form21), "C:\Downloads\$Charset_7.png")>
+    <InlineData(GetType(Form24), "C:\Downloads\$Charset_15.png")>
+    Public Sub FailedDownloadIsToldInAMessageBoxAndSavesNothing(ByVal formType As Type, ByVal saved As String)
+        Assert.Equal({Title}, Click(formType))
+        Assert.False(IO.File.Exists(saved))
     End Sub
 End Class
