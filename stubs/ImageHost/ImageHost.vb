@@ -1,5 +1,5 @@
-' Stand-in for the image hosts that the forms download from (www.petit-fichier.fr, img15.hostingpics.net,
-' www.hostingpics.net), which cannot be reached here. Reached as an HTTP proxy (http_proxy), it answers each
+' Stand-in for the image hosts that the forms download from (www.petit-fichier.fr, img15.hostingpics.net),
+' which cannot be reached here. Reached as an HTTP proxy (http_proxy), it answers each
 ' GET with the bytes of FOLDER/HOST/PATH for the requested URL, and 404 where there is no such file.
 ' Usage: ImageHost.exe PORT FOLDER
 Public Module ImageHost
