@@ -2,18 +2,18 @@ Public Class Form10
     ''' <summary>
     ''' Full path of the saved file; no other form here writes to it.
     ''' </summary>
-    Dim directory As String = "C:\Downloads\$Charset_1.png"
+    Dim filePath As String = "C:\Downloads\$Charset_1.png"
     Dim title As String = "CharSet :: By Evnelor"
 
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         ' Without overwrite, DownloadFile throws on an existing file; this check prevents that.
-        If (System.IO.File.Exists(directory)) Then
+        If (System.IO.File.Exists(filePath)) Then
             MsgBox("Le fichier existe déjà ! ", MsgBoxStyle.Information, title)
         Else
             ' A failure throws here, so the success message is never shown.
             Try
-                My.Computer.Network.DownloadFile(" http://www.petit-fichier.fr/2012/11/02/image-23/image-23.png", directory)
+                My.Computer.Network.DownloadFile(" http://www.petit-fichier.fr/2012/11/02/image-23/image-23.png", filePath)
                 MsgBox("Le fichier a bien étè telechargé !", MsgBoxStyle.Information, title)
             Catch ex As Exception
                 MsgBox(ex.Message, MsgBoxStyle.Critical, title)

@@ -1,18 +1,18 @@
 Public Class Form24
     ''' <summary>
-    ''' Full file path, not a folder; no other form here writes to it.
+    ''' Full path of the saved file; no other form here writes to it.
     ''' </summary>
-    Dim directory As String = "C:\Downloads\$Charset_15.png"
+    Dim filePath As String = "C:\Downloads\$Charset_15.png"
     Dim title As String = "CharSet :: By Evnelor"
 
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        If (System.IO.File.Exists(directory)) Then
+        If (System.IO.File.Exists(filePath)) Then
             MsgBox("Le fichier existe déjà ! ", MsgBoxStyle.Information, title)
         Else
             ' The success message appears only if this call returns without throwing.
             Try
-                My.Computer.Network.DownloadFile("http://img15.hostingpics.net/pics/200169image10.png", directory)
+                My.Computer.Network.DownloadFile("http://img15.hostingpics.net/pics/200169image10.png", filePath)
                 MsgBox("Le fichier a bien étè telechargé !", MsgBoxStyle.Information, title)
             Catch ex As Exception
                 MsgBox(ex.Message, MsgBoxStyle.Critical, title)
